@@ -33,7 +33,7 @@ if [ "$(as_postgres -c "SELECT 1 FROM pg_database WHERE datname = 'pharmacy'")" 
     PGPASSWORD=pharmacy psql -h 127.0.0.1 -U pharmacy -d pharmacy -q -v ON_ERROR_STOP=1 -f db/schema.sql -f db/sample.sql
 fi
 
-dotnet build src/App.vbproj -nologo -v q -clp:NoSummary
+dotnet build src/App.vbproj -nologo -v q
 
 # Mono's ASP.NET compiles VB pages with vbnc, which Debian does not ship: this vbnc runs the
 # Roslyn VB compiler that the build puts into bin/roslyn.
