@@ -4,7 +4,7 @@ INSERT INTO category VALUES ('TAB', 'Tablets'), ('D''CAP', 'Capsules'), ('SYR', 
 INSERT INTO item VALUES
     (1, 'Paracetamol 500 mg', 'TAB'),
     (2, 'Amoxicillin 250 mg', 'D''CAP'),
-    (3, 'Cough syrup 100 ml', 'SYR'),
+    (3, 'Children''s cough syrup 100 ml', 'SYR'),
     (4, 'Cetirizine 10 mg', 'TAB'),
     (5, 'Omeprazole 20 mg', 'D''CAP');
 

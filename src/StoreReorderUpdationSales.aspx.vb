@@ -264,59 +264,59 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
                     ' For example, a blank MinStock passes against ReorderMin 5, but a blank
                     ' MaxStock fails against any positive reorder level.
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum stock must be greater than minimum stock')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum stock must be greater than minimum stock')")
                         CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value)) < Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum stock must not be less than minimum reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum stock must not be less than minimum reorder level')")
                         CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value)) < Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum stock must not be less than medium reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum stock must not be less than medium reorder level')")
                         CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value)) < Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum stock must not be less than maximum reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum stock must not be less than maximum reorder level')")
                         CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     'reorder
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Minimum reorder level must not be greater than medium reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Minimum reorder level must not be greater than medium reorder level')")
                         CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Minimum reorder level must not be greater than maximum reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Minimum reorder level must not be greater than maximum reorder level')")
                         CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value)) < Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Medium  reorder level must be greater than minimum reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Medium  reorder level must be greater than minimum reorder level')")
                         CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum reorder level must be greater than medium reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum reorder level must be greater than medium reorder level')")
                         CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value)) < Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMedium"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum reorder level must be greater than medium reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum reorder level must be greater than medium reorder level')")
                         CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Focus()
                         Exit Sub
                     End If
 
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMaxStock"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Maximum reorder level must not be greater than maximum stock')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Maximum reorder level must not be greater than maximum stock')")
                         CType(.Items(i).FindControl("txtReorderMax"), HtmlInputText).Focus()
                         Exit Sub
                     End If
                     If Integer.Parse(IIf(CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Value)) > Integer.Parse(IIf(CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value = "", 0, CType(.Items(i).FindControl("txtReorderMin"), HtmlInputText).Value)) Then
-                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & CType(.Items(i).FindControl("lblItem"), Label).Text & ") Minimum stock must be less than or equal to minimum reorder level')")
+                        _genFun.RunScript(Me, "ShowError('Warning','(Item-" & HttpUtility.JavaScriptStringEncode(CType(.Items(i).FindControl("lblItem"), Label).Text) & ") Minimum stock must be less than or equal to minimum reorder level')")
                         CType(.Items(i).FindControl("txtMinStock"), HtmlInputText).Focus()
                         Exit Sub
                     End If

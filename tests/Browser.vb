@@ -56,8 +56,8 @@ Friend Class Browser
 
     ''' <summary>The messages that the page's startup scripts show.</summary>
     Public Function Messages() As List(Of String)
-        Return (From found In Regex.Matches(Html, "ShowError\(\s*'([^']*)',\s*'([^']*)'\)").Cast(Of Match)()
-                Select found.Groups(1).Value & ": " & found.Groups(2).Value.Trim()).ToList()
+        Return (From found In Regex.Matches(Html, "ShowError\(\s*'([^']*)',\s*'((?:[^'\\]|\\.)*)'\)").Cast(Of Match)()
+                Select found.Groups(1).Value & ": " & Regex.Unescape(found.Groups(2).Value).Trim()).ToList()
     End Function
 
     Private Sub Receive(ByVal response As HttpResponseMessage)

@@ -38,6 +38,12 @@ Public Class SaveTests
         browser.Press("btSave", "rptReorderUpdation$ctl01$txtReorderMax=31")
         Assert.Equal({"Warning: (Item-Paracetamol 500 mg) Maximum stock must not be less than maximum reorder level"}, browser.Messages())
         Assert.Equal(saved, SavedLevels(1))
+
+        browser = Browser.SignedIn("1")
+        browser.Press("btnShow", browser.Tick("SYR"), "txtFromDate=01/11/2026", "txtToDate=30/11/2026")
+        browser.Press("btSave", "rptReorderUpdation$ctl00$txtMinStock=99")
+        Assert.Equal({"Warning: (Item-Children's cough syrup 100 ml) Maximum stock must be greater than minimum stock"}, browser.Messages())
+        Assert.Equal(saved, SavedLevels(1))
     End Sub
 
     <Fact>
