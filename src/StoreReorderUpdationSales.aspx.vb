@@ -190,10 +190,9 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
 
             Next
 
-            Dim chars As Char() = New Char() {","}
             ' Only the trailing comma is trimmed. If no checkbox is ticked the string stays empty
             ' and the user is told to select a category.
-            strCategory = strCategory.TrimEnd(chars)
+            strCategory = strCategory.TrimEnd(","c)
             If Not strCategory = "" Then
 
                 ' The argument order is max, min, reorder max, reorder medium, reorder min, which
@@ -249,7 +248,6 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
     Protected Sub btSave_Click(sender As Object, e As EventArgs) Handles btSave.Click
         Dim _ReorderUpdationList As New List(Of ReOrderUpdationStoreDTO)
         Dim _ReorderUpdationDTO As ReOrderUpdationStoreDTO
-        Dim _PharmacyStoreBLL As New PharmacyStoreBLL
         Dim objResult As Object
         Try
             With rptReorderUpdation
@@ -335,8 +333,6 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
 
                 Next
             End With
-
-            objResult = New Object
 
             ' The list holds one entry per row of rptReorderUpdation, in row order, and is saved
             ' for the current store counter from the session.
