@@ -180,7 +180,7 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
             ' category item template or CType fails and the Catch shows 'Failed to load details'.
             For i As Integer = 0 To rptCategory.Items.Count - 1
                 With rptCategory
-                    If (CType(.Items(i).FindControl("chkRoWSelect"), CheckBox)).Checked = True Then
+                    If CType(.Items(i).FindControl("chkRoWSelect"), CheckBox).Checked = True Then
                         ' Each selected category code is wrapped in single quotes, with any quote
                         ' inside it doubled, and followed by a comma. For example, codes A and B'C
                         ' build 'A','B''C', and the last comma is trimmed below.
@@ -199,8 +199,8 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
                 ' is not the order of the fields on screen. The dates go as the dd/MM/yyyy strings
                 ' typed, and the day values go as text.
                 _DtItemList = New PharmacyStoreBLL().GetItemsByCategoryForReOrderUpdateSales(Session("StoreCounter"), strCategory, txtFromDate.Value,
-                                                                 txtToDate.Value, (txtMaxDays.Text), (txtMinDays.Text), (txtReOrderMax.Text),
-                                                                  (txtReOrderMedium.Text), (txtReOrderMin.Text))
+                                                                 txtToDate.Value, txtMaxDays.Text, txtMinDays.Text, txtReOrderMax.Text,
+                                                                  txtReOrderMedium.Text, txtReOrderMin.Text)
 
                 If _DtItemList.Rows.Count > 0 Then
                     If _DtItemList Is Nothing Then
@@ -336,10 +336,10 @@ Partial Class PharmacyStore_StoreReorderUpdationSales
 
             ' The list holds one entry per row of rptReorderUpdation, in row order, and is saved
             ' for the current store counter from the session.
-            objResult = New PharmacyStoreBLL().SaveReOrderUpdation(_ReorderUpdationList, (Session("StoreCounter")))
+            objResult = New PharmacyStoreBLL().SaveReOrderUpdation(_ReorderUpdationList, Session("StoreCounter"))
             ' Only a Boolean result gives feedback. Any other result type shows no message and
             ' leaves the entry view open.
-            If TypeOf (objResult) Is Boolean Then
+            If TypeOf objResult Is Boolean Then
                 If CBool(objResult) = True Then
                     _genFun.RunScript(Me, "ShowError('Info','Data saved successfully ')")
                     ' After a successful save the page goes back to the selection view, and focus
